@@ -1,0 +1,69 @@
+Imports System.IO
+
+Module CFGread
+
+    Public Function ReadCfgValue(key As String, file As String) As String
+
+        Dim cfg = IO.File.ReadAllLines(file)
+        ' Stays Nothing when no line starts with the key.
+        Dim value As String = Nothing
+
+        For Each line As String In cfg
+            If line.StartsWith(key) Then
+                ' Skips the key plus one separator and strips quotes: key Name on line Name "x"
+                ' gives x.
+                value = line.Substring(key.Length + 1).Replace(ControlChars.Quote, "")
+                Exit For
+            End If
+        Next
+
+        Return value
+    End Function
+
+    Public Sub WriteCfgValue(key As String, value As String, file__1 As String)
+
+        Dim it As Integer = file__1.LastIndexOf("."c)
+        Dim extension = file__1.Substring(it)
+        ' Example: apt.cfg gives apt.tmp in the same folder.
+        Dim tempfile As String = file__1.Replace(extension, ".tmp")
+
+        Using reader As New StreamReader(file__1)
+            Using writer As New StreamWriter(tempfile)
+
+                Dim line As String
+                Dim flag As Boolean = False
+
+                Do
+                    line = reader.ReadLine()
+
+                    If line Is Nothing Then
+                        Exit Do
+                    End If
+
+                    If line.StartsWith(key) Then
+                        line = String.Format("{0} {1}{2}{3}", key, ControlChars.Quote, value, ControlChars.Quote)
+                        flag = True
+                    End If
+
+                    writer.WriteLine(line)
+
+                Loop
+
+                ' A key found on no line is appended.
+                If Not flag Then
+                    writer.WriteLine(String.Format("{0} {1}{2}{3}", key, ControlChars.Quote, value, ControlChars.Quote))
+                End If
+
+                reader.Close()
+                writer.Close()
+
+            End Using
+        End Using
+
+        ' File.Move throws if the destination exists, so the original is deleted first, after both
+        ' streams are closed.
+        IO.File.Delete(file__1)
+        IO.File.Move(tempfile, file__1)
+    End Sub
+
+End Module
