@@ -9,7 +9,7 @@ Module CFGread
         Dim value As String = Nothing
 
         For Each line As String In cfg
-            If line.StartsWith(key) Then
+            If line.StartsWith(key & " ") Then
                 ' Skips the key plus one separator and strips quotes: key Name on line Name "x"
                 ' gives x.
                 value = line.Substring(key.Length + 1).Replace(ControlChars.Quote, "")
@@ -22,10 +22,8 @@ Module CFGread
 
     Public Sub WriteCfgValue(key As String, value As String, file__1 As String)
 
-        Dim it As Integer = file__1.LastIndexOf("."c)
-        Dim extension = file__1.Substring(it)
         ' Example: apt.cfg gives apt.tmp in the same folder.
-        Dim tempfile As String = file__1.Replace(extension, ".tmp")
+        Dim tempfile As String = Path.ChangeExtension(file__1, ".tmp")
 
         Using reader As New StreamReader(file__1)
             Using writer As New StreamWriter(tempfile)
@@ -40,7 +38,7 @@ Module CFGread
                         Exit Do
                     End If
 
-                    If line.StartsWith(key) Then
+                    If line.StartsWith(key & " ") Then
                         line = String.Format("{0} {1}{2}{3}", key, ControlChars.Quote, value, ControlChars.Quote)
                         flag = True
                     End If

@@ -14,6 +14,7 @@ Public Class CFGreadTests
     <Theory>
     <InlineData("Name", "Bob")>
     <InlineData("Rent", Nothing)>
+    <InlineData("Nam", Nothing)>
     Public Sub ReadsValueOrNothing(key As String, expected As String)
         Assert.Equal(expected, ReadCfgValue(key, NewFile()))
     End Sub
@@ -21,6 +22,7 @@ Public Class CFGreadTests
     <Theory>
     <InlineData("Name", "Alice", "Name ""Alice""|Floor 3")>
     <InlineData("Rent", "900", "Name ""Bob""|Floor 3|Rent ""900""")>
+    <InlineData("Nam", "X", "Name ""Bob""|Floor 3|Nam ""X""")>
     Public Sub WritesThroughTmpFile(key As String, value As String, expected As String)
         Dim file = NewFile()
         WriteCfgValue(key, value, file)
