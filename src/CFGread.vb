@@ -20,12 +20,12 @@ Module CFGread
         Return value
     End Function
 
-    Public Sub WriteCfgValue(key As String, value As String, file__1 As String)
+    Public Sub WriteCfgValue(key As String, value As String, file As String)
 
         ' Example: apt.cfg gives apt.tmp in the same folder.
-        Dim tempfile As String = Path.ChangeExtension(file__1, ".tmp")
+        Dim tempfile As String = Path.ChangeExtension(file, ".tmp")
 
-        Using reader As New StreamReader(file__1)
+        Using reader As New StreamReader(file)
             Using writer As New StreamWriter(tempfile)
 
                 Dim line As String
@@ -60,8 +60,8 @@ Module CFGread
 
         ' File.Move throws if the destination exists, so the original is deleted first, after both
         ' streams are closed.
-        IO.File.Delete(file__1)
-        IO.File.Move(tempfile, file__1)
+        IO.File.Delete(file)
+        IO.File.Move(tempfile, file)
     End Sub
 
 End Module
