@@ -29,7 +29,7 @@ Module CFGread
             Using writer As New StreamWriter(tempfile)
 
                 Dim line As String
-                Dim flag As Boolean = False
+                Dim found As Boolean = False
 
                 Do
                     line = reader.ReadLine()
@@ -40,7 +40,7 @@ Module CFGread
 
                     If line.StartsWith(key & " ") Then
                         line = String.Format("{0} {1}{2}{3}", key, ControlChars.Quote, value, ControlChars.Quote)
-                        flag = True
+                        found = True
                     End If
 
                     writer.WriteLine(line)
@@ -48,7 +48,7 @@ Module CFGread
                 Loop
 
                 ' A key found on no line is appended.
-                If Not flag Then
+                If Not found Then
                     writer.WriteLine(String.Format("{0} {1}{2}{3}", key, ControlChars.Quote, value, ControlChars.Quote))
                 End If
 
